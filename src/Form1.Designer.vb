@@ -55,6 +55,8 @@ Partial Class Form1
         Me.Controls.Add(Me.Label1)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.Name = "Form1"
+        'Set here, before the window is made: Mono hangs when Form1_Load changes it during the first Show.
+        Me.ShowInTaskbar = False
         Me.Text = "awal"
         Me.ResumeLayout(False)
         Me.PerformLayout()
