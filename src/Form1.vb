@@ -16,6 +16,8 @@ Public Class Form1
 
     End Sub
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        ' Mono raises Load again each time ShowInTaskbar re-creates the window.
+        If RecreatingHandle Then Return
 
         NotifyIcon1.BalloonTipText = "Finger"
         NotifyIcon1.Text = "HRD"
@@ -62,9 +64,10 @@ Public Class Form1
 
     Private Sub NotifyIcon1_MouseDoubleClick(sender As Object, e As MouseEventArgs) Handles NotifyIcon1.MouseDoubleClick
         ' bring to focus
+        ' Restored first: under Mono the window that ShowInTaskbar re-creates keeps this state.
+        Me.WindowState = FormWindowState.Normal
         ShowInTaskbar = True
         NotifyIcon1.Visible = False
-        Me.WindowState = FormWindowState.Normal
         Me.Show()
     End Sub
 
