@@ -4,6 +4,8 @@ Public Class Form1
         Dim notemenu As New ContextMenu()
         Dim item As New MenuItem("Exit")
         ' Exit ends the message loop, which stops the schedule too.
+        ' The icon is disposed first: Mono's finalizer could otherwise hang the process on its way out.
+        AddHandler item.Click, Sub(s, ev) NotifyIcon1.Dispose()
         AddHandler item.Click, Sub(s, ev) Application.Exit()
         notemenu.MenuItems.Add(item)
         ' Assign it to our notifyicon
