@@ -81,6 +81,11 @@ Public Module X
         Return Sh("xdotool search --onlyvisible --name '^" & name & "$'") <> ""
     End Function
 
+    ' The balloon "Finger" shows and then goes; it covers the tray icon while it shows.
+    Public Function BalloonCameAndWent() As Boolean
+        Return Until(Function() Shown("Finger"), 5) AndAlso Until(Function() Not Shown("Finger"), 25)
+    End Function
+
     ' WM_STATE and _NET_WM_STATE of every window named awal.
     Public Function WindowState() As String
         Return Sh("for w in $(xdotool search --name '^awal$'); do xprop -id $w WM_STATE _NET_WM_STATE; done")

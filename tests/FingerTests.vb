@@ -3,16 +3,20 @@ Public Class StartTests
     <Fact>
     Public Sub ComesUpWithATickingClockAndItsTrayIcon()
         Using finger As New Finger()
-            Dim clock = Sh("xdotool search --name '^[0-9]+:[0-9]{2}:[0-9]{2}$' getwindowname")
-            Assert.Matches("^\d{1,2}:\d\d:\d\d$", clock)
-            Assert.True(Until(Function() Sh("xdotool search --name '^[0-9]+:[0-9]{2}:[0-9]{2}$' getwindowname") <> clock, 3), "the clock stands still")
-            Assert.True(Shown("Finger"), "no balloon")
-            Assert.True(Until(Function() Not Shown("Finger"), 15))
+            Assert.True(Until(Function() Clock() <> "", 3), "no clock in the form H:mm:ss")
+            Dim first = Clock()
+            Assert.True(Until(Function() Clock() <> first, 3), "the clock stands still")
+            Assert.True(BalloonCameAndWent(), "no balloon")
             Sh("xdotool mousemove --window " & TrayIcon() & " 9 9")
             Assert.True(Until(Function() Shown("HRD"), 5), "no tray icon with the tooltip HRD")
             Assert.False(finger.Process.HasExited)
         End Using
     End Sub
+
+    ' The label's text, while it has the form H:mm:ss.
+    Private Function Clock() As String
+        Return Sh("xdotool search --name '^[0-9]{1,2}:[0-9]{2}:[0-9]{2}$' getwindowname")
+    End Function
 End Class
 
 <Collection("desktop")>
@@ -50,7 +54,7 @@ Public Class TrayTests
     <Fact>
     Public Sub MinimizeSendsItToTheTray()
         Using finger As New Finger()
-            Assert.True(Until(Function() Not Shown("Finger"), 15))
+            Assert.True(BalloonCameAndWent())
             Sh("xdotool search --name '^awal$' windowminimize")
             Assert.True(Until(Function() Shown("Finger"), 5), "no balloon")
             Assert.Contains("Iconic", WindowState())
@@ -63,8 +67,8 @@ Public Class TrayTests
     Public Sub DoubleClickOnTheTrayIconBringsItBack()
         Using finger As New Finger()
             Sh("xdotool search --name '^awal$' windowminimize")
-            Assert.True(Until(Function() Not Shown("Finger"), 25))
-            Sh("xdotool mousemove --window " & TrayIcon() & " 9 9 click --repeat 2 --delay 100 1")
+            Assert.True(BalloonCameAndWent())
+            Sh("xdotool mousemove --window " & TrayIcon() & " 9 9 sleep 0.3 click --repeat 2 --delay 100 1")
             Assert.True(Until(Function() Shown("awal"), 5), "the window did not come back")
             AssertBackOnTheTaskbar()
         End Using
@@ -82,8 +86,8 @@ Public Class TrayTests
     <Fact>
     Public Sub ExitInTheTrayMenuEndsTheProgram()
         Using finger As New Finger()
-            Assert.True(Until(Function() Not Shown("Finger"), 15))
-            Sh("xdotool mousemove --window " & TrayIcon() & " 9 9 click 3")
+            Assert.True(BalloonCameAndWent())
+            Sh("xdotool mousemove --window " & TrayIcon() & " 9 9 sleep 0.3 click 3")
             Assert.True(Until(Function() Shown("Menu PopUp"), 5), "no tray menu")
             Sh("xdotool search --onlyvisible --name '^Menu PopUp$' mousemove --window %1 20 12 sleep 0.3 click 1")
             Assert.True(finger.Process.WaitForExit(10000), "the program did not end")
