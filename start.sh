@@ -10,7 +10,7 @@ if [ -z "$DISPLAY" ]; then
   sleep 1
 fi
 if ! (exec 3<>/dev/tcp/127.0.0.1/81) 2>/dev/null; then
-  python3 -u -m http.server 81 --bind 127.0.0.1 --directory stubs >/dev/null 2>>"${FINGER_SERVER_LOG:-/tmp/finger-server.log}" &
+  python3 -u -m http.server 81 --bind 127.0.0.1 --directory stubs >/dev/null 2>>/tmp/finger-server.log &
 fi
 links=$(mktemp -d)
 mkdir -p "$links/http:/localhost:81/finger"
