@@ -57,8 +57,9 @@ Public Class TrayTests
             Assert.True(BalloonCameAndWent())
             Sh("xdotool search --name '^awal$' windowminimize")
             Assert.True(Until(Function() Shown("Finger"), 5), "no balloon")
-            Assert.Contains("Iconic", WindowState())
-            Assert.Contains("_NET_WM_STATE_SKIP_TASKBAR", WindowState())
+            Dim state = WindowState()
+            Assert.Contains("Iconic", state)
+            Assert.Contains("_NET_WM_STATE_SKIP_TASKBAR", state)
             Assert.NotEqual("", TrayIcon())
         End Using
     End Sub
